@@ -1,0 +1,18 @@
+Option Strict On
+Option Explicit On
+
+
+Namespace My
+    
+    Partial Friend Class MyApplication
+        
+        Public Sub New()
+            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Me.SaveMySettingsOnExit = True
+        End Sub
+        
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.Form1
+        End Sub
+    End Class
+End Namespace
